@@ -455,7 +455,6 @@ Namespace ASP
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
             BuildControlTree(Me)
-            ValidateRequestMode = ValidateRequestMode.Disabled
         End Sub
 
         Public Overrides Function GetTypeHashCode() As Integer
