@@ -2,14 +2,15 @@
 Public Class Site
     Implements IDisposable
 
-    Public Const Address As String = "http://127.0.0.1:18080"
+    Private Const Port As String = "18080"
+    Public Const Address As String = "http://127.0.0.1:" & Port
     Private ReadOnly DataDir As String = Path.Combine(Path.GetTempPath(), "reset-tests-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Server As Process
 
     Public Sub New()
         Dim Root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
         Dim Start As New ProcessStartInfo("bash", Path.Combine(Root, "start.sh")) With {.UseShellExecute = False}
-        Start.EnvironmentVariables("PORT") = "18080"
+        Start.EnvironmentVariables("PORT") = Port
         Start.EnvironmentVariables("DATA_DIR") = DataDir
         ' The data layer's database file lies in the working directory, as it does for the site.
         Directory.CreateDirectory(DataDir)
@@ -40,6 +41,7 @@ Public Class Site
     Public Sub Dispose() Implements IDisposable.Dispose
         Process.Start("kill", "-TERM " & Server.Id).WaitForExit()
         Server.WaitForExit()
+        Directory.Delete(DataDir, True)
     End Sub
 End Class
 
