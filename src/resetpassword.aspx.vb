@@ -51,7 +51,6 @@ Partial Class logins_resetpassword
 
     Public Sub QueryPasswordStrengthPolicy(PasswordStrengthPolicyID As Integer)
 
-        Dim ErrMsg As String = ""
         Dim returnValue As New DataTable
         returnValue = Passwordstate.PasswordStrengthPolicy.QueryPasswordStrengthPolicy((PasswordStrengthPolicyID))
 
@@ -168,7 +167,6 @@ Partial Class logins_resetpassword
         Dim ResponseToReturn As Boolean = True
 
         Dim TotalScore As Integer = 0
-        Dim PasswordStrengthPolicyName As String = ""
         Dim PasswordStrengthCompliance As Integer = 0
 
         '/ Check to see if we need to enforce Password Compliance
