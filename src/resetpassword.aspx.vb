@@ -51,11 +51,10 @@ Partial Class logins_resetpassword
 
     Public Sub QueryPasswordStrengthPolicy(PasswordStrengthPolicyID As Integer)
 
-        Dim returnValue As New DataTable
-        returnValue = Passwordstate.PasswordStrengthPolicy.QueryPasswordStrengthPolicy((PasswordStrengthPolicyID))
+        Dim returnValue As DataTable = Passwordstate.PasswordStrengthPolicy.QueryPasswordStrengthPolicy(PasswordStrengthPolicyID)
 
         If returnValue.Rows.Count = 0 Then
-            HttpContext.Current.Session("FunctionCall") = "Page = " + Page.Request.Url.AbsolutePath + ", Method = " + System.Reflection.MethodBase.GetCurrentMethod().Name.ToString
+            HttpContext.Current.Session("FunctionCall") = "Page = " + Page.Request.Url.AbsolutePath + ", Method = " + System.Reflection.MethodBase.GetCurrentMethod().Name
             ' Passing False leaves the response running instead of ending it. FunctionCall is
             ' stored in session before the redirect.
             Response.Redirect("/error/recordnotfound.aspx", False)
