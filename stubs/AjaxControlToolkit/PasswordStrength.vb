@@ -16,55 +16,17 @@ Namespace AjaxControlToolkit
 
         Private Shared ReadOnly Script As String = New StreamReader(GetType(PasswordStrength).Assembly.GetManifestResourceStream("PasswordStrength.js")).ReadToEnd()
 
+        ' Set by the page on every request: the meter shows text above the box's left edge, and the
+        ' classes and the descriptions are ";"-separated, weakest first.
         Public Property TargetControlID As String
-            Get
-                Return ViewState("TargetControlID")
-            End Get
-            Set(value As String)
-                ViewState("TargetControlID") = value
-            End Set
-        End Property
-
-        ' Set by the page on every request: the meter shows text above the box's left edge.
         Public Property DisplayPosition As DisplayPosition
         Public Property StrengthIndicatorType As StrengthIndicatorTypes
-
         Public Property HelpStatusLabelID As String
-            Get
-                Return ViewState("HelpStatusLabelID")
-            End Get
-            Set(value As String)
-                ViewState("HelpStatusLabelID") = value
-            End Set
-        End Property
-
         Public Property PrefixText As String
-            Get
-                Return ViewState("PrefixText")
-            End Get
-            Set(value As String)
-                ViewState("PrefixText") = value
-            End Set
-        End Property
-
-        ' The classes and the descriptions, ";"-separated, weakest first.
         Public Property StrengthStyles As String
-            Get
-                Return ViewState("StrengthStyles")
-            End Get
-            Set(value As String)
-                ViewState("StrengthStyles") = value
-            End Set
-        End Property
-
         Public Property TextStrengthDescriptions As String
-            Get
-                Return ViewState("TextStrengthDescriptions")
-            End Get
-            Set(value As String)
-                ViewState("TextStrengthDescriptions") = value
-            End Set
-        End Property
+
+        ' The policy's values below are set on first load only, so they are kept in ViewState for postbacks.
 
         ' The weights of length, digits, casing and symbols, "length;numeric;casing;symbols".
         Public Property CalculationWeightings As String
